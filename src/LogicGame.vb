@@ -315,6 +315,26 @@ Module LogicGame
     End Sub
 
     ''' <summary>
+    ''' Ends a round: the player wins past 10 or when the opponent holds no card, loses below 0 or
+    ''' with no card left; else the next round starts.
+    ''' </summary>
+    Sub KonecRaunda()
+        KartIgrokov()
+        If Boy > 10 Or OstatokV = 0 Then
+            Scene = 18
+            POBED += 1
+            IGR += 1
+            MonS.Play()
+        ElseIf Boy < 0 Or OstatokM = 0 Then
+            Scene = 21
+            IGR += 1
+            HahS.Play()
+        Else
+            Scene = 7
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Removes the player's played cards. Code -3 falls outside the remaining count in DrawPole.
     ''' The opponent's played cards with codes 1..13 get a jail term of srok, so codes 0 and 14 are
     ''' never jailed.
