@@ -38,4 +38,79 @@ Public Class Game1
         spriteBatch.End()
         MyBase.Draw(gameTime)
     End Sub
+
+    Private EscNaj As Boolean = False
+
+    Protected Overrides Sub Update(ByVal gameTime As GameTime)
+        fps = CSng(gameTime.ElapsedGameTime.TotalMilliseconds)
+        Dim mysh = Mouse.GetState()
+        tM = New Vector2(mysh.X, mysh.Y)
+        ' A press acts once, on the frame the button or key goes down.
+        If mysh.LeftButton = ButtonState.Pressed Then
+            If Not Naj Then Klik()
+            Naj = True
+        Else
+            Naj = False
+        End If
+        Dim esc = Keyboard.GetState().IsKeyDown(Keys.Escape)
+        If esc And Not EscNaj Then Escape()
+        EscNaj = esc
+        MyBase.Update(gameTime)
+    End Sub
+
+    Private Function Knopka(ByVal x As Single, ByVal y As Single, ByVal w As Integer, ByVal h As Integer) As Boolean
+        Return New Rectangle(CInt(x), CInt(y), w, h).Contains(tM)
+    End Function
+
+    Public Sub Escape()
+        Select Case Scene
+            Case 3
+                Me.Exit()
+            Case 7
+                Scene = 27
+            Case 27
+                Scene = 7
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' A click at tM on what the current scene draws there.
+    ''' </summary>
+    Public Sub Klik()
+        Select Case Scene
+            Case 3
+                If Knopka(84, 185, 270, 60) Then
+                    TapS.Play()
+                    GameNewPorovnu()
+                    Scene = 7
+                    StarS.Play()
+                ElseIf Knopka(84, 255, 270, 60) Then
+                    TapS.Play()
+                    Scene = 30
+                ElseIf Knopka(84, 325, 270, 60) Then
+                    TapS.Play()
+                    OpenWWW()
+                ElseIf Knopka(84, 395, 270, 60) Then
+                    TapS.Play()
+                    Me.Exit()
+                End If
+            Case 27
+                If Knopka(480, 35, 270, 60) Then
+                    TapS.Play()
+                    Scene = 7
+                ElseIf Knopka(480, 105, 270, 60) Then
+                    TapS.Play()
+                    Scene = 3
+                ElseIf Knopka(688, 183, 80, 105) Then
+                    TapS.Play()
+                    Zvuk = If(Zvuk > 0, Zvuk - 0.25F, 1)
+                    SoundEffect.MasterVolume = Zvuk
+                End If
+            Case 30
+                If Knopka(534, 99, 270, 60) Then
+                    TapS.Play()
+                    Scene = 3
+                End If
+        End Select
+    End Sub
 End Class

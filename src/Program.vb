@@ -271,7 +271,7 @@ Module ResursGame
 
     Public Sub OpenWWW()
         Try
-            System.Diagnostics.Process.Start("http://shop.example/mini-games")
+            System.Diagnostics.Process.Start(New ProcessStartInfo("http://shop.example/mini-games") With {.UseShellExecute = True})
         Catch ex As Exception
         End Try
     End Sub
