@@ -94,6 +94,47 @@ Public Class Game1
                     TapS.Play()
                     Me.Exit()
                 End If
+            Case 7
+                ' A held, free hand card goes into the next empty slot; a card in a slot goes home.
+                For i = 0 To 11
+                    If Knopka(KM(i, 3), KM(i, 4), 55, 80) Then
+                        If KM(i, 2) > -1 Then
+                            BM(KM(i, 2), 2) = -3
+                            KM(i, 2) = -3
+                            KM(i, 3) = KM(i, 5)
+                            KM(i, 4) = KM(i, 6)
+                        ElseIf KM(i, 0) > -1 And KM(i, 1) < 1 And NomerBoyM() > -1 Then
+                            Dim slot = NomerBoyM()
+                            KM(i, 2) = slot
+                            BM(slot, 2) = i
+                            KM(i, 3) = BM(slot, 0)
+                            KM(i, 4) = BM(slot, 1)
+                            KartaS.Play()
+                        End If
+                        Return
+                    End If
+                Next
+                If Knopka(621, 273, 108, 108) Then
+                    tA = 255
+                    Scene = 8
+                End If
+            Case 10
+                If Knopka(621, 273, 108, 108) Then
+                    SrokMinus()
+                    ProverkaUrovny()
+                    Select Case CarM.VicL
+                        Case 1
+                            Scene = 12
+                            CopS.Play()
+                        Case -1
+                            Scene = 15
+                            CopS.Play()
+                        Case Else
+                            KonecRaunda()
+                    End Select
+                End If
+            Case 18, 21
+                If Knopka(621, 273, 108, 108) Then Scene = 3
             Case 27
                 If Knopka(480, 35, 270, 60) Then
                     TapS.Play()
