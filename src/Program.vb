@@ -92,13 +92,12 @@ Module ResursGame
     ''' </summary>
     Function NomerBoyM() As Integer
         Dim i As Integer
-        Dim Nomer As Integer = -3
         For i = 0 To 3
             If BM(i, 2) < 0.0F Then
                 Return i
             End If
         Next
-        Return Nomer
+        Return -3
     End Function
 
     Sub GameNewPorovnu()
