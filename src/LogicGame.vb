@@ -5,7 +5,7 @@ Module LogicGame
         'отрисовка всей игры
         Select Case Scene
             Case 3
-                spriteBatch.Draw(MenuT, New Vector2(0, 0), New Rectangle(0, 0, 800, 480), Color.White)
+                spriteBatch.Draw(MenuT, Vector2.Zero, New Rectangle(0, 0, 800, 480), Color.White)
                 spriteBatch.Draw(MenuT, New Vector2(84, 185), New Rectangle(0, 490, 270, 60), Color.White)
                 spriteBatch.Draw(MenuT, New Vector2(84, 85 * 3), New Rectangle(321, 490, 270, 60), Color.White)
                 spriteBatch.Draw(MenuT, New Vector2(84, 325), New Rectangle(0, 570, 270, 60), Color.White)
@@ -88,7 +88,7 @@ Module LogicGame
             Case 26
             Case 27
                 'FonPauz
-                spriteBatch.Draw(FonsT, New Vector2(0, 0), New Rectangle(0, 0, 800, 480), Color.White)
+                spriteBatch.Draw(FonsT, Vector2.Zero, New Rectangle(0, 0, 800, 480), Color.White)
                 spriteBatch.Draw(MenuT, New Vector2(480, 35), New Rectangle(0, 490, 270, 60), Color.White)
                 spriteBatch.Draw(MenuT, New Vector2(480, 105), New Rectangle(321, 570, 270, 60), Color.White)
                 spriteBatch.Draw(MenuT, New Vector2(688, 183), New Rectangle(640, 520, 80, 105), Color.White)
@@ -96,7 +96,7 @@ Module LogicGame
             Case 28
             Case 29
             Case 30
-                spriteBatch.Draw(FonsT, New Vector2(0, 0), New Rectangle(0, 480, 800, 480), Color.White)
+                spriteBatch.Draw(FonsT, Vector2.Zero, New Rectangle(0, 480, 800, 480), Color.White)
                 spriteBatch.Draw(MenuT, New Vector2(534, 99), New Rectangle(321, 570, 270, 60), Color.White)
         End Select
     End Sub
@@ -175,7 +175,6 @@ Module LogicGame
     ''' whether that side played a given code: 13 here, 0 in MirM and MirV, 12 in CarM and CarV.
     ''' </summary>
     Private Function VzrivatM() As Boolean
-        Dim vzr As Boolean = False
         For i = 0 To 3
             If BM(i, 2) > -1 Then
                 If KM(BM(i, 2), 0) = 13 Then
@@ -183,10 +182,9 @@ Module LogicGame
                 End If
             End If
         Next
-        Return vzr
+        Return False
     End Function
     Private Function VzrivatV() As Boolean
-        Dim vzr As Boolean = False
         For i = 0 To 3
             If BV(i, 2) > -1 Then
                 If KV(BV(i, 2), 0) = 13 Then
@@ -194,10 +192,9 @@ Module LogicGame
                 End If
             End If
         Next
-        Return vzr
+        Return False
     End Function
     Private Function MirM() As Boolean
-        Dim mir As Boolean = False
         For i = 0 To 3
             If BM(i, 2) > -1 Then
                 If KM(BM(i, 2), 0) = 0 Then
@@ -205,10 +202,9 @@ Module LogicGame
                 End If
             End If
         Next
-        Return mir
+        Return False
     End Function
     Private Function MirV() As Boolean
-        Dim mir As Boolean = False
         For i = 0 To 3
             If BV(i, 2) > -1 Then
                 If KV(BV(i, 2), 0) = 0 Then
@@ -216,10 +212,9 @@ Module LogicGame
                 End If
             End If
         Next
-        Return mir
+        Return False
     End Function
     Private Function CarM() As Boolean
-        Dim car As Boolean = False
         For i = 0 To 3
             If BM(i, 2) > -1 Then
                 If KM(BM(i, 2), 0) = 12 Then
@@ -227,10 +222,9 @@ Module LogicGame
                 End If
             End If
         Next
-        Return car
+        Return False
     End Function
     Private Function CarV() As Boolean
-        Dim car As Boolean = False
         For i = 0 To 3
             If BV(i, 2) > -1 Then
                 If KV(BV(i, 2), 0) = 12 Then
@@ -238,7 +232,7 @@ Module LogicGame
                 End If
             End If
         Next
-        Return car
+        Return False
     End Function
 
     ''' <summary>
@@ -401,14 +395,14 @@ Module LogicGame
     End Sub
 
     Private Sub DrawPole()
-        spriteBatch.Draw(PoleT, New Vector2(0, 0), New Rectangle(0, 0, 800, 480), Color.White)
+        spriteBatch.Draw(PoleT, Vector2.Zero, New Rectangle(0, 0, 800, 480), Color.White)
         spriteBatch.Draw(PoleT, New Vector2(700, 0), New Rectangle(100, 500, 110, 40), Color.FromNonPremultiplied(255, 255, 255, 174))
         ' The lower-right indicator uses one sprite in scene 7, another in scenes 10, 18 and 21,
         ' and a dimmed one in every other board scene.
         If Scene = 7 Then
-            spriteBatch.Draw(PoleT, New Vector2(84 * 7 + 33, 85 * 3 + 18), New Rectangle(240, 485, 108, 108), Color.FromNonPremultiplied(255, 255, 255, 255))
+            spriteBatch.Draw(PoleT, New Vector2(84 * 7 + 33, 85 * 3 + 18), New Rectangle(240, 485, 108, 108), Color.White)
         ElseIf Scene = 10 Or Scene = 18 Or Scene = 21 Then
-            spriteBatch.Draw(PoleT, New Vector2(84 * 7 + 33, 85 * 3 + 18), New Rectangle(480, 485, 108, 108), Color.FromNonPremultiplied(255, 255, 255, 255))
+            spriteBatch.Draw(PoleT, New Vector2(84 * 7 + 33, 85 * 3 + 18), New Rectangle(480, 485, 108, 108), Color.White)
         Else
             spriteBatch.Draw(PoleT, New Vector2(84 * 7 + 33, 85 * 3 + 18), New Rectangle(360, 485, 108, 108), Color.FromNonPremultiplied(180, 180, 180, 127))
         End If
@@ -561,7 +555,7 @@ Module LogicGame
                 spriteBatch.Draw(KarT, New Vector2(KM(nom, 3), KM(nom, 4)), New Rectangle(700, 95, 55, 80), Color.White)
                 ' One pip per remaining term, 7 pixels apart.
                 For i = 1 To KM(nom, 1)
-                    spriteBatch.Draw(KarT, New Vector2(KM(nom, 3) + 9 + i * 7, KM(nom, 4) + 7), New Rectangle(770, 210, 6, 6), Color.FromNonPremultiplied(255, 255, 255, 255))
+                    spriteBatch.Draw(KarT, New Vector2(KM(nom, 3) + 9 + i * 7, KM(nom, 4) + 7), New Rectangle(770, 210, 6, 6), Color.White)
                 Next
                 Return
             Else
