@@ -98,13 +98,13 @@ Public Class Game1
                 ' A held, free hand card goes into the next empty slot; a card in a slot goes home.
                 For i = 0 To 11
                     If Knopka(KM(i, 3), KM(i, 4), 55, 80) Then
+                        Dim slot = NomerBoyM()
                         If KM(i, 2) > -1 Then
                             BM(KM(i, 2), 2) = -3
                             KM(i, 2) = -3
                             KM(i, 3) = KM(i, 5)
                             KM(i, 4) = KM(i, 6)
-                        ElseIf KM(i, 0) > -1 And KM(i, 1) < 1 And NomerBoyM() > -1 Then
-                            Dim slot = NomerBoyM()
+                        ElseIf KM(i, 0) > -1 And KM(i, 1) < 1 And slot > -1 Then
                             KM(i, 2) = slot
                             BM(slot, 2) = i
                             KM(i, 3) = BM(slot, 0)
